@@ -10,40 +10,11 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()>
 Public Class emr_dynamictemplatemaster_aspx
     Inherits Global.EMR_DynamicTemplateMaster
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
     Private Shared __stringResource As Object
     Private Shared __fileDependencies As Object
-
-    Protected WithEvents ScriptManager1 As Global.System.Web.UI.ScriptManager
-    Protected WithEvents imgBtnCallControlAdd As Global.System.Web.UI.WebControls.ImageButton
-    Protected WithEvents lblTemplateName As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents btSave As Global.System.Web.UI.HtmlControls.HtmlInputButton
-    Protected WithEvents hdnPageType As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hdnEcnSlno As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hdnParentID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents hdnEcnOrder As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents btnMoveUp As Global.System.Web.UI.WebControls.Button
-    Protected WithEvents btnMoveDown As Global.System.Web.UI.WebControls.Button
-    Protected WithEvents btnShowAddCntrl As Global.System.Web.UI.WebControls.Button
-    Protected WithEvents plsHolderControlDesign As Global.System.Web.UI.WebControls.PlaceHolder
-    Protected WithEvents div_CreateControl As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents img_Div_CC_Close As Global.System.Web.UI.WebControls.ImageButton
-    Protected WithEvents txtControlLabel As Global.System.Web.UI.HtmlControls.HtmlInputText
-    Protected WithEvents OptControlType As Global.System.Web.UI.HtmlControls.HtmlSelect
-    Protected WithEvents btnShowHtmlEditor As Global.System.Web.UI.HtmlControls.HtmlImage
-    Protected WithEvents hdnhtmlset As Global.System.Web.UI.HtmlControls.HtmlInputHidden
-    Protected WithEvents btnAddControl As Global.System.Web.UI.WebControls.Button
-    Protected WithEvents bbtnRemoveControl As Global.System.Web.UI.WebControls.Button
-    Protected WithEvents btnAddChild As Global.System.Web.UI.WebControls.Button
-    Protected WithEvents UpdatePanel1 As Global.System.Web.UI.UpdatePanel
-    Protected WithEvents txtTemplateName As Global.System.Web.UI.HtmlControls.HtmlInputText
-    Protected WithEvents btnGenTemplate As Global.System.Web.UI.HtmlControls.HtmlInputButton
-    Protected WithEvents btnCreateNewTemplate As Global.System.Web.UI.HtmlControls.HtmlInputButton
-    Protected WithEvents lstSavedTemplate As Global.System.Web.UI.WebControls.ListBox
-    Protected WithEvents btnGetSavedTemplate As Global.System.Web.UI.HtmlControls.HtmlInputButton
-    Protected WithEvents divFooterTools As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-    Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
 
     <System.Diagnostics.DebuggerNonUserCode()>
     Public Sub New()
