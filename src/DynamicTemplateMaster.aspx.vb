@@ -495,7 +495,7 @@ Public Class EMR_DynamicTemplateMaster
             Dim objTemplateBLL As New DynamicTemplateBLL()
 
             If String.IsNullOrEmpty(txtControlLabel.Value.Trim) Then
-                _genFun.RunScript(Me, "ShowError('Error','Caption cannot be blank')", True)
+                _genFun.RunScript(Me, "ShowError('Error','Caption cannot be blank');", True)
                 Exit Sub
             End If
 
@@ -517,7 +517,7 @@ Public Class EMR_DynamicTemplateMaster
                     objCtrlData.EccControlData = txtCkEditor.Text
 
                     If String.IsNullOrEmpty(objCtrlData.EccControlData.Trim) Then
-                        _genFun.RunScript(Me, "ShowError('Error','No Html String was added')", False)
+                        _genFun.RunScript(Me, "ShowError('Error','No Html String was added');", False)
                         Exit Sub
                     End If
 
@@ -545,13 +545,13 @@ Public Class EMR_DynamicTemplateMaster
             ' Check if the data in the tempalteName 
 
             If String.IsNullOrEmpty(txtTemplateName.Value.Trim()) Then
-                _genFun.RunScript(Me, "ShowError('Error','Template Name cannot be blank')", True)
+                _genFun.RunScript(Me, "ShowError('Error','Template Name cannot be blank');", True)
                 Exit Sub
             End If
 
             If objTemplateBLL.CheckIfTemplateNameExist(txtTemplateName.Value) Then
 
-                _genFun.RunScript(Me, "ShowError('Error','Template Name Already Exist')", False)
+                _genFun.RunScript(Me, "ShowError('Error','Template Name Already Exist');", False)
                 Exit Sub
             Else
                 ' The Description of the Template is passed on and Primary Key of the template is returned 
@@ -573,7 +573,7 @@ Public Class EMR_DynamicTemplateMaster
                 imgBtnCallControlAdd.Visible = True
 
             Else
-                _genFun.RunScript(Me, "ShowError('Error','Error while creating template')", False)
+                _genFun.RunScript(Me, "ShowError('Error','Error while creating template');", False)
             End If
 
         Catch ex As Exception
@@ -631,7 +631,7 @@ Public Class EMR_DynamicTemplateMaster
             If objTemplateBLL.RemoveControl(objCtrlData) Then
                 hdnEcnSlno.Value = ""
                 CreatePageFor(hdnPageType.Value)
-                _genFun.RunScript(Me, "ShowError('Info','Control Removed')", False)
+                _genFun.RunScript(Me, "ShowError('Info','Control Removed');", False)
 
             End If
 

@@ -27,10 +27,12 @@ Namespace CKEditor.NET
             End Get
         End Property
 
+        ' Registered again on each UpdatePanel postback; the flag keeps the text from being encoded twice.
         Protected Overrides Sub OnPreRender(e As EventArgs)
             MyBase.OnPreRender(e)
             ScriptManager.RegisterOnSubmitStatement(Me, GetType(CKEditorControl), ClientID,
-                "var ck = document.getElementById('" & ClientID & "'); if (ck) ck.value = ck.value.replace(/&/g, '&amp;').replace(/</g, '&lt;').replace(/>/g, '&gt;');")
+                "var ck = document.getElementById('" & ClientID & "'); " &
+                "if (ck && !ck.encoded) { ck.encoded = true; ck.value = ck.value.replace(/&/g, '&amp;').replace(/</g, '&lt;').replace(/>/g, '&gt;'); }")
         End Sub
 
         Protected Overrides Sub AddAttributesToRender(writer As HtmlTextWriter)
