@@ -2,9 +2,9 @@
 # Installs what is missing, builds, starts MariaDB and the site, and prints the page's address.
 set -euo pipefail
 cd "$(dirname "$0")"
-ROOT=$PWD PORT=${PORT:-8080} RUN=/tmp/dynamic-template-site
+ROOT=$PWD PORT=8080 RUN=/tmp/dynamic-template-site
 missing=""
-for p in mono-complete mono-fastcgi-server4 nginx mariadb-server; do
+for p in curl mono-complete mono-fastcgi-server4 nginx mariadb-server; do
     dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"
 done
 if [ -n "$missing" ]; then
