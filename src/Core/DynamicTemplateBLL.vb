@@ -107,24 +107,12 @@ Namespace Cylaza.Sysatro.CAS.Core
 
         ' Swaps the order of a control with its nearest sibling on the given side.
         Private Function SwapWithSibling(slno As Integer, side As String, direction As String) As Boolean
-            Using conn As MySqlConnection = Open()
-                Dim sibling As New DataTable
-                sibling.Load(Command(conn, "SELECT S.ECN_SLNO, S.ECN_ORDER, C.ECN_ORDER AS OWN_ORDER FROM DYNAMIC_TEMPLATE_CONTROL C " &
-                                     "JOIN DYNAMIC_TEMPLATE_CONTROL S ON S.ECN_TYPE = C.ECN_TYPE AND S.ECN_PARENTSLNO <=> C.ECN_PARENTSLNO " &
-                                     "AND S.ECN_ORDER " & side & " C.ECN_ORDER WHERE C.ECN_SLNO = @p0 ORDER BY S.ECN_ORDER " & direction & " LIMIT 1", slno).ExecuteReader())
-                If sibling.Rows.Count = 0 Then Return False
-                Using tran As MySqlTransaction = conn.BeginTransaction()
-                    Dim sql As String = "UPDATE DYNAMIC_TEMPLATE_CONTROL SET ECN_ORDER = @p1 WHERE ECN_SLNO = @p0"
-                    Dim cmd As MySqlCommand = Command(conn, sql, slno, sibling.Rows(0)("ECN_ORDER"))
-                    cmd.Transaction = tran
-                    cmd.ExecuteNonQuery()
-                    cmd = Command(conn, sql, sibling.Rows(0)("ECN_SLNO"), sibling.Rows(0)("OWN_ORDER"))
-                    cmd.Transaction = tran
-                    cmd.ExecuteNonQuery()
-                    tran.Commit()
-                End Using
-                Return True
-            End Using
+            Dim sibling As DataRowCollection = Query("SELECT S.ECN_SLNO, S.ECN_ORDER, C.ECN_ORDER AS OWN_ORDER FROM DYNAMIC_TEMPLATE_CONTROL C " &
+                                                     "JOIN DYNAMIC_TEMPLATE_CONTROL S ON S.ECN_TYPE = C.ECN_TYPE AND S.ECN_PARENTSLNO <=> C.ECN_PARENTSLNO " &
+                                                     "AND S.ECN_ORDER " & side & " C.ECN_ORDER WHERE C.ECN_SLNO = @p0 ORDER BY S.ECN_ORDER " & direction & " LIMIT 1", slno).Rows
+            If sibling.Count = 0 Then Return False
+            Return Execute("UPDATE DYNAMIC_TEMPLATE_CONTROL SET ECN_ORDER = IF(ECN_SLNO = @p0, @p1, @p2) WHERE ECN_SLNO IN (@p0, @p3)",
+                           slno, sibling(0)("ECN_ORDER"), sibling(0)("OWN_ORDER"), sibling(0)("ECN_SLNO")) = 2
         End Function
     End Class
 End Namespace

@@ -2,8 +2,6 @@
 ' multi-line text box for HTML. The browser HTML-encodes its text before every submit,
 ' full or UpdatePanel postback, so that the page's request validation lets it through;
 ' the posted text is decoded again, so Text holds the HTML as it was typed.
-Imports System.Collections.Specialized
-
 Namespace CKEditor.NET
     Public Class CKEditorControl
         Inherits WebControl
