@@ -420,6 +420,10 @@ Public Class EMR_DynamicTemplateMaster
     Protected Sub btnGetSavedTemplate_ServerClick(sender As Object, e As EventArgs) Handles btnGetSavedTemplate.ServerClick
         Try
             Dim TemplateId As String = lstSavedTemplate.SelectedValue
+            If IsNothing(lstSavedTemplate.SelectedItem) Then
+                _genFun.RunScript(Me, "ShowError('Error','Select a Saved Template');", True)
+                Exit Sub
+            End If
             txtTemplateName.Value = lstSavedTemplate.SelectedItem.Text
             lblTemplateName.InnerText = lstSavedTemplate.SelectedItem.Text
             txtTemplateName.Disabled = True
