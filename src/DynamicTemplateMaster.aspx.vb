@@ -287,8 +287,8 @@ Public Class EMR_DynamicTemplateMaster
 
 
             Dim HtmlTable As New HtmlTable()
-            Dim hTmlrow As New HtmlTableRow()
-            Dim hTmlCeLL As New HtmlTableCell()
+            Dim htmlRow As New HtmlTableRow()
+            Dim htmlCell As New HtmlTableCell()
 
 
             Dim HtmlImg As New HtmlGenericControl("img")
@@ -318,27 +318,27 @@ Public Class EMR_DynamicTemplateMaster
                 Case "HTML"
                     'Printing the First Label
                     HtmlTable.Attributes.Add("width", "100%")
-                    hTmlCeLL = New HtmlTableCell()
-                    hTmlCeLL.InnerText = LblName
-                    hTmlCeLL.Attributes.Add("style", "width:150px")
-                    hTmlCeLL.Attributes.Add("class", "tdLabelName")
-                    hTmlrow.Controls.Add(hTmlCeLL)
+                    htmlCell = New HtmlTableCell()
+                    htmlCell.InnerText = LblName
+                    htmlCell.Attributes.Add("style", "width:150px")
+                    htmlCell.Attributes.Add("class", "tdLabelName")
+                    htmlRow.Controls.Add(htmlCell)
 
 
                     'Printing the Element Name
-                    hTmlCeLL = New HtmlTableCell()
-                    hTmlCeLL.Controls.Add(_htmlObj)
-                    hTmlCeLL.Attributes.Add("class", "tdHtmlContent")
-                    hTmlrow.Controls.Add(hTmlCeLL)
+                    htmlCell = New HtmlTableCell()
+                    htmlCell.Controls.Add(_htmlObj)
+                    htmlCell.Attributes.Add("class", "tdHtmlContent")
+                    htmlRow.Controls.Add(htmlCell)
 
-                    hTmlCeLL = New HtmlTableCell()
-                    hTmlCeLL.Controls.Add(HtmlImg)
-                    hTmlCeLL.Controls.Add(HtmlImgConfig)
-                    hTmlCeLL.Controls.Add(HtmlImgDwn)
-                    hTmlCeLL.Attributes.Add("class", "tdContolEditor")
+                    htmlCell = New HtmlTableCell()
+                    htmlCell.Controls.Add(HtmlImg)
+                    htmlCell.Controls.Add(HtmlImgConfig)
+                    htmlCell.Controls.Add(HtmlImgDwn)
+                    htmlCell.Attributes.Add("class", "tdContolEditor")
 
-                    hTmlrow.Controls.Add(hTmlCeLL)
-                    HtmlTable.Controls.Add(hTmlrow)
+                    htmlRow.Controls.Add(htmlCell)
+                    HtmlTable.Controls.Add(htmlRow)
 
                 Case "NEWDIV"
                     'This function will be Called to Control divs that 
@@ -347,32 +347,32 @@ Public Class EMR_DynamicTemplateMaster
 
                     HtmlTable.Attributes.Add("width", "100%")
 
-                    hTmlCeLL = New HtmlTableCell()
-                    hTmlCeLL.Controls.Add(_htmlObj)
-                    hTmlCeLL.Controls.Add(HtmlImg)
-                    hTmlCeLL.Controls.Add(HtmlImgConfig)
-                    hTmlCeLL.Controls.Add(HtmlImgDwn)
-                    hTmlrow.Controls.Add(hTmlCeLL)
-                    HtmlTable.Controls.Add(hTmlrow)
+                    htmlCell = New HtmlTableCell()
+                    htmlCell.Controls.Add(_htmlObj)
+                    htmlCell.Controls.Add(HtmlImg)
+                    htmlCell.Controls.Add(HtmlImgConfig)
+                    htmlCell.Controls.Add(HtmlImgDwn)
+                    htmlRow.Controls.Add(htmlCell)
+                    HtmlTable.Controls.Add(htmlRow)
                 Case Else
                     HtmlTable.Attributes.Add("width", "100%")
-                    hTmlCeLL = New HtmlTableCell()
-                    hTmlCeLL.InnerText = LblName
-                    hTmlCeLL.Attributes.Add("style", "width:150px")
+                    htmlCell = New HtmlTableCell()
+                    htmlCell.InnerText = LblName
+                    htmlCell.Attributes.Add("style", "width:150px")
 
-                    hTmlrow.Controls.Add(hTmlCeLL)
+                    htmlRow.Controls.Add(htmlCell)
 
 
-                    hTmlCeLL = New HtmlTableCell()
+                    htmlCell = New HtmlTableCell()
 
-                    hTmlCeLL.Controls.Add(_htmlObj)
-                    hTmlCeLL.Controls.Add(HtmlImg)
-                    hTmlCeLL.Controls.Add(HtmlImgConfig)
-                    hTmlCeLL.Controls.Add(HtmlImgDwn)
+                    htmlCell.Controls.Add(_htmlObj)
+                    htmlCell.Controls.Add(HtmlImg)
+                    htmlCell.Controls.Add(HtmlImgConfig)
+                    htmlCell.Controls.Add(HtmlImgDwn)
 
-                    hTmlrow.Controls.Add(hTmlCeLL)
+                    htmlRow.Controls.Add(htmlCell)
 
-                    HtmlTable.Controls.Add(hTmlrow)
+                    HtmlTable.Controls.Add(htmlRow)
 
             End Select
             OutDiv.Controls.Add(HtmlTable)
