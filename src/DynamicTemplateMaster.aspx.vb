@@ -82,13 +82,13 @@ Public Class EMR_DynamicTemplateMaster
                     Case "HTML"
                         'Add the html and its label
                         Dim tempDiv As New HtmlGenericControl("div")
-                        tempDiv.Attributes.Add("id", CType(dtTempTree.Rows(i)("ECN_SLNO"), String))
+                        tempDiv.Attributes.Add("id", dtTempTree.Rows(i)("ECN_SLNO"))
 
                         If Not IsDBNull(dtTempTree.Rows(i)("ECN_PARENTSLNO")) Then
-                            tempDiv.Attributes.Add("data-parentid", CType(dtTempTree.Rows(i)("ECN_PARENTSLNO"), String))
+                            tempDiv.Attributes.Add("data-parentid", dtTempTree.Rows(i)("ECN_PARENTSLNO"))
                         End If
                         If Not IsDBNull(dtTempTree.Rows(i)("ECC_CONTROLDATA")) Then
-                            tempDiv.InnerHtml = CType(dtTempTree.Rows(i)("ECC_CONTROLDATA"), String)
+                            tempDiv.InnerHtml = dtTempTree.Rows(i)("ECC_CONTROLDATA")
                         End If
 
                         ' Create a div For Label
@@ -163,8 +163,8 @@ Public Class EMR_DynamicTemplateMaster
                     Dim tempPrevOuterDiv As New HtmlGenericControl()
                     Dim intItemsInStack = stackTemp.Count
                     While intItemsInStack > Convert.ToInt32(dtTempTree.Rows(i)("Level"))
-                        tempPrevOuterDiv = CType(stackTemp.Pop(), HtmlGenericControl)
-                        tempPrevMasterouterdiv = CType(stackTemp.Pop(), HtmlGenericControl)
+                        tempPrevOuterDiv = stackTemp.Pop()
+                        tempPrevMasterouterdiv = stackTemp.Pop()
                         tempPrevMasterouterdiv.Controls.Add(tempPrevOuterDiv)
                         stackTemp.Push(tempPrevMasterouterdiv)
                         intItemsInStack = stackTemp.Count
@@ -175,7 +175,7 @@ Public Class EMR_DynamicTemplateMaster
                     ' Add the control to the top most one and must onle be 
                     If dtTempTree.Rows(i)("ECC_CONTROLTYPE") <> "NEWDIV" Then
 
-                        temp = CType(stackTemp.Pop(), HtmlGenericControl)
+                        temp = stackTemp.Pop()
                         temp.Controls.Add(AddLabelForControl(dtTempTree.Rows(i)("ECC_DESC"), _LabelControl, dtTempTree.Rows(i)("ECC_CONTROLTYPE"), _HtmlControl))
                         OuterDiv = New HtmlGenericControl()
                         OuterDiv = temp
@@ -193,14 +193,14 @@ Public Class EMR_DynamicTemplateMaster
         Dim TopmostDiv As New HtmlGenericControl()
         Dim tempMastrDiv As New HtmlGenericControl()
         While stackTemp.Count > 1
-            tempMastrDiv = CType(stackTemp.Pop(), HtmlGenericControl)
+            tempMastrDiv = stackTemp.Pop()
 
-            TopmostDiv = CType(stackTemp.Pop(), HtmlGenericControl)
+            TopmostDiv = stackTemp.Pop()
             TopmostDiv.Controls.Add(tempMastrDiv)
             stackTemp.Push(TopmostDiv)
         End While
 
-        plsHolderControlDesign.Controls.Add(CType(stackTemp.Pop(), Control))
+        plsHolderControlDesign.Controls.Add(stackTemp.Pop())
         Return True
     End Function
 
