@@ -258,9 +258,7 @@ Public Class emr_dynamictemplatemaster_aspx
         ctrl.ApplyStyleSheetSkin(Me)
         ctrl.ID = "txtCkEditor"
         ctrl.ExtraPlugins = "textbox,label,textarea"
-        Dim editor As CKEditorControl = ctrl
-        Dim editorHeight As Unit = New Unit(250.0R, UnitType.Pixel)
-        editor.Height = editorHeight
+        ctrl.Height = New Unit(250.0R, UnitType.Pixel)
         ctrl.BasePath = "~/ckeditor"
         Return ctrl
     End Function
